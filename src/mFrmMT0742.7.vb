@@ -61,7 +61,7 @@ Partial Public Class mFrmMT0742
 
         ' Each field is taken from the product master only when its item flag is 0. A nonzero flag
         ' keeps the file's value. The supplier also needs gintKoteiSiire to be 0.
-        If gintKoteiSiire = 0 AndAlso gudt項目Data(6).intFlag = 0 Then
+        If gintKoteiSiire = 0 AndAlso gudt項目Data(14).intFlag = 0 Then
             gudtTNATZ(intdate).mintSIIRE = gobjSyohn.mudtSYOHN(0).mintSIIRE
         End If
 
@@ -167,9 +167,9 @@ FncDate_Check_Err:
 
         ' True converts with subTAXIN, False with subTAXOut.
         If blnTAX = True Then
-            FncTAX_Comp = FncTaxSyori(intDATE, intTAXNO, 1, mintHasu, True, decSou)
+            FncTAX_Comp = FncTaxSyori(intDATE, intTAXNO, intTAXKUBN, mintHasu, True, decSou)
         Else
-            FncTAX_Comp = FncTaxSyori(intDATE, intTAXNO, 1, mintHasu, False, decSou)
+            FncTAX_Comp = FncTaxSyori(intDATE, intTAXNO, intTAXKUBN, mintHasu, False, decSou)
         End If
 
     End Function
@@ -240,6 +240,21 @@ FncDate_Check_Err:
 
     End Sub
 
+    '******************************************************************************
+    '*　処理概要   : 処理済みファイルの削除 (定義202のフォルダ、先頭名、保存日数。0 日は全て残す)
+    '*　パラメータ : なし
+    '*******************************************************************************
+    Private Sub SubOK_FIle_Delete()
+        With gudt項目Data(202)
+            If .intFlag = 0 OrElse Not Directory.Exists(.strDummy) Then Exit Sub
+            For Each strFile As String In Directory.GetFiles(.strDummy, .strName.Trim & "*")
+                If File.GetLastWriteTime(strFile) < Now.AddDays(-.intFlag) Then
+                    File.Delete(strFile)
+                End If
+            Next
+        End With
+    End Sub
+
     Private Function Fnc実行後処理() As Boolean
         Dim blnReturn As Boolean
         blnReturn = True
@@ -269,6 +284,7 @@ Fnc実行後処理_Err:
     Private Function Fnc実行後処理_Go() As Boolean
         Dim blnReturn As Boolean
         Dim streadf As StreamReader
+        Dim stwritef As StreamWriter
         Dim strLineBuffer As String
         Dim intLoop_Co As Integer
 
@@ -276,6 +292,10 @@ Fnc実行後処理_Err:
 
         intLoop_Co = 0
         streadf = New StreamReader(gstrReadFile, System.Text.Encoding.Default)
+        '処理済みファイル (定義202のフォルダ、先頭名＋日時) へ書き出す
+        Directory.CreateDirectory(gudt項目Data(202).strDummy)
+        stwritef = New StreamWriter(Path.Combine(gudt項目Data(202).strDummy, gudt項目Data(202).strName.Trim & _
+                                    Format(Now, "yyyyMMddHHmmss") & Path.GetExtension(gstrReadFile)), False, System.Text.Encoding.Default)
 
         '処理中メッセｰジ表示
         CntFP.mcntFPstrMsg = "後処理中です。"
@@ -291,6 +311,7 @@ Fnc実行後処理_Err:
         intLoop_Co = -4
         Do While streadf.Peek <> -1
             strLineBuffer = streadf.ReadLine()
+            stwritef.WriteLine(strLineBuffer)
             intLoop_Co = intLoop_Co + 1
             If intLoop_Co > 0 Then
                 CntFP.mcntFPintPbar(1) = intLoop_Co
@@ -298,6 +319,8 @@ Fnc実行後処理_Err:
             End If
         Loop
         streadf.Close()
+        stwritef.Close()
+        File.Delete(gstrReadFile)
 
         '処理中メッセｰジ消去
         CntFP.mcntFPstrMsg = ""
