@@ -46,7 +46,7 @@ Public Class mFrmRptPrint
         Size = New Size(1000, 850)
         KeyPreview = True
 
-        mpvwPrint = New PrintPreviewControl With {.Dock = DockStyle.Fill, .AutoZoom = True}
+        mpvwPrint = New PrintPreviewControl With {.Dock = DockStyle.Fill}
         Dim pnl As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 36}
         Dim btnClose As New Button With {.Text = "閉じる", .Width = 90}
         Dim btnPrev As New Button With {.Text = "前ページ", .Width = 90}
@@ -64,6 +64,7 @@ Public Class mFrmRptPrint
         Select Case gintPrintType
             Case 1
                 mpvwPrint.Document = mdocPrint
+                mpvwPrint.Zoom = 1.0               ' 100%; AutoZoom makes the page too small to read
             Case 2, 3
                 Try
                     If gintPrintType = 2 Then
@@ -110,11 +111,15 @@ Public Class mFrmRptPrint
 
     ''' <summary>Printer: gstrPrinterNm, else gstrIniプリンター, else the default; A4 when it has it.</summary>
     Private Sub subSetPrinter()
+        ' Only installed names are set: Mono throws on an unknown printer name.
+        Dim lstInstalled As New List(Of String)
+        For Each strName As String In PrinterSettings.InstalledPrinters
+            lstInstalled.Add(strName)
+        Next
         For Each strName As String In New String() {gstrPrinterNm, gstrIniプリンター}
-            If Not String.IsNullOrEmpty(strName) Then
+            If Not String.IsNullOrEmpty(strName) AndAlso lstInstalled.Contains(strName) Then
                 mdocPrint.PrinterSettings.PrinterName = strName
-                If mdocPrint.PrinterSettings.IsValid Then Exit For
-                mdocPrint.PrinterSettings = New PrinterSettings
+                Exit For
             End If
         Next
         For Each ps As PaperSize In mdocPrint.PrinterSettings.PaperSizes

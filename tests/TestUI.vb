@@ -54,7 +54,7 @@ Public Module TestUI
     End Sub
 
     '---- ダイアログへの応答 ----
-    '次に開いたダイアログ (メインの画面以外) へ答える。答えたら True を返す関数を順に登録する
+    '開いたダイアログ (メインの画面以外) へ答える。答えたら True を返す関数を登録する (合うものの最初が使われる)
     Public Sub Answer(ByVal fnc As Func(Of Form, Boolean))
         SyncLock mobjAnswers
             mobjAnswers.Add(fnc)
@@ -73,14 +73,12 @@ Public Module TestUI
             If Not frm.Visible OrElse Not frm.Modal OrElse mobjSeen.Contains(frm) Then Continue For
             If Not mdicSince.ContainsKey(frm) Then mdicSince(frm) = Now
             If frm.GetType().Name = "MessageBoxForm" AndAlso Not Messages.Contains(fncText(frm)) Then Messages.Add(fncText(frm))
-            Dim fnc As Func(Of Form, Boolean) = Nothing
+            Dim fnc As Func(Of Form, Boolean)
             SyncLock mobjAnswers
-                If mobjAnswers.Count > 0 Then fnc = mobjAnswers(0)
+                fnc = mobjAnswers.FirstOrDefault(Function(f) f(frm))
+                mobjAnswers.Remove(fnc)
             End SyncLock
-            If fnc IsNot Nothing AndAlso fnc(frm) Then
-                SyncLock mobjAnswers
-                    mobjAnswers.RemoveAt(0)
-                End SyncLock
+            If fnc IsNot Nothing Then
                 mobjSeen.Add(frm)
             ElseIf frm.GetType().Name = "MessageBoxForm" OrElse Now > mdicSince(frm).AddSeconds(5) Then
                 '答えの無いメッセージは OK、答えの無いダイアログは閉じる
@@ -98,7 +96,7 @@ Public Module TestUI
 
     Private Sub fncClick(ByVal frm As Form, ByVal intResult As DialogResult)
         For Each btn As Button In fncAll(frm).OfType(Of Button)()
-            If btn.DialogResult = intResult Then btn.PerformClick() : Exit Sub
+            If btn.Text = intResult.ToString() OrElse btn.DialogResult = intResult Then btn.PerformClick() : Exit Sub
         Next
         frm.DialogResult = intResult
     End Sub
@@ -251,10 +249,11 @@ Public Module TestImport
         Return CType(G("gudtTNATZ"), Array).GetValue(intLine)
     End Function
 
-    '画面定義を書き換えて起動し直す (例: SetDefinition の組)
+    '画面定義を書き換えて起動し直す (項目と値の組)。処理済みファイルのフォルダーはいつも作業フォルダーの OK
     Public Function StartWithDefinition(ByVal ParamArray strItems() As String) As MT0742.mFrmMT0742
         StartProgram()
         CloseAll()
+        SetDefinition("Xml正常ファイル", Path.Combine(WorkPath, "OK") & ",OK_棚卸File,0030,000,00000,000,0000,0000,0000,")
         For i As Integer = 0 To strItems.Length - 1 Step 2
             SetDefinition(strItems(i), strItems(i + 1))
         Next
