@@ -44,7 +44,6 @@ Public Class mFrmRptPrint
         Text = "エラーリスト"
         StartPosition = FormStartPosition.CenterScreen
         Size = New Size(1000, 850)
-        KeyPreview = True
 
         mpvwPrint = New PrintPreviewControl With {.Dock = DockStyle.Fill}
         Dim pnl As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 36}
@@ -61,22 +60,21 @@ Public Class mFrmRptPrint
     End Sub
 
     Private Sub mFrmRptPrint_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Select Case gintPrintType
-            Case 1
-                mpvwPrint.Document = mdocPrint
-                mpvwPrint.Zoom = 1.0               ' 100%; AutoZoom makes the page too small to read
-            Case 2, 3
-                Try
-                    If gintPrintType = 2 Then
-                        subPrint()
-                    Else
-                        ActiveReports.Export.Pdf.PdfExport.Export(mdocPrint, gobjCommDB.mstrCSV_Write_File_Name)
-                    End If
-                Catch ex As Exception
-                    MessageBox.Show(ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                End Try
-                Close()
-        End Select
+        Try
+            subSetPrinter()
+            Select Case gintPrintType
+                Case 1
+                    mpvwPrint.Document = mdocPrint
+                    mpvwPrint.Zoom = 1.0               ' 100%; AutoZoom makes the page too small to read
+                Case 2
+                    subPrint()
+                Case 3
+                    ActiveReports.Export.Pdf.PdfExport.Export(mdocPrint, gobjCommDB.mstrCSV_Write_File_Name)
+            End Select
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        If gintPrintType = 2 OrElse gintPrintType = 3 Then Close()
     End Sub
 
     ''' <summary>Prints without a progress dialog.</summary>
@@ -109,7 +107,8 @@ Public Class mFrmRptPrint
         Next
     End Sub
 
-    ''' <summary>Printer: gstrPrinterNm, else gstrIniプリンター, else the default; A4 when it has it.</summary>
+    ''' <summary>Printer: gstrPrinterNm, else gstrIniプリンター, else the default; A4 when it has it (also for
+    ''' the preview and the PDF, so they match the print).</summary>
     Private Sub subSetPrinter()
         ' Only installed names are set: Mono throws on an unknown printer name.
         Dim lstInstalled As New List(Of String)
