@@ -19,22 +19,14 @@ Public Class mFrmRptPrint
     Private mintPageTotal As Integer
 
     ' Column widths in 1/100 inch; the last column (エラー内容) takes what is left.
-    Private Shared ReadOnly mintColW() As Integer = {40, 70, 45, 55, 65, 30, 105, 85}
+    Private Shared ReadOnly mintColW() As Integer = {40, 70, 45, 55, 65, 30, 120, 85}
     Private Const LINE_H As Single = 18
     Private Const TITLE_H As Single = 55
     Private Const FOOT_H As Single = 25
 
     Public Sub New()
-        Dim strFamily As String = "ＭＳ ゴシック"
-        Dim strInstalled As New List(Of String)
-        For Each f As FontFamily In FontFamily.Families
-            strInstalled.Add(f.Name)
-        Next
-        For Each s As String In New String() {"ＭＳ ゴシック", "MS Gothic", "IPAGothic", "IPAゴシック"}
-            If strInstalled.Contains(s) Then strFamily = s : Exit For
-        Next
-        mfntBody = New Font(strFamily, 9)
-        mfntTitle = New Font(strFamily, 14, FontStyle.Bold)
+        mfntBody = New Font("ＭＳ ゴシック", 9)
+        mfntTitle = New Font("ＭＳ ゴシック", 14, FontStyle.Bold)
 
         mdocPrint = New PrintDocument
         mdocPrint.DocumentName = gstrPGMID & " エラーリスト"
@@ -48,45 +40,30 @@ Public Class mFrmRptPrint
         mpvwPrint = New PrintPreviewControl With {.Dock = DockStyle.Fill}
         Dim pnl As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 36}
         Dim btnClose As New Button With {.Text = "閉じる", .Width = 90}
-        Dim btnPrev As New Button With {.Text = "前ページ", .Width = 90}
-        Dim btnNext As New Button With {.Text = "次ページ", .Width = 90}
         AddHandler btnClose.Click, Sub() Close()
-        AddHandler btnPrev.Click, Sub() If mpvwPrint.StartPage > 0 Then mpvwPrint.StartPage -= 1
-        AddHandler btnNext.Click, Sub() If mpvwPrint.StartPage < mintPageTotal - 1 Then mpvwPrint.StartPage += 1
-        pnl.Controls.AddRange(New Control() {btnClose, btnPrev, btnNext})
+        pnl.Controls.Add(btnClose)
         Controls.Add(mpvwPrint)
         Controls.Add(pnl)
         CancelButton = btnClose
     End Sub
 
     Private Sub mFrmRptPrint_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Try
-            subSetPrinter()
-            Select Case gintPrintType
-                Case 1
-                    mpvwPrint.Document = mdocPrint
-                    mpvwPrint.Zoom = 1.0               ' 100%; AutoZoom makes the page too small to read
-                Case 2
-                    subPrint()
-                Case 3
-                    ActiveReports.Export.Pdf.PdfExport.Export(mdocPrint, gobjCommDB.mstrCSV_Write_File_Name)
-            End Select
-        Catch ex As Exception
-            MessageBox.Show(ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
-        End Try
+        subSetPrinter()
+        Select Case gintPrintType
+            Case 1
+                mpvwPrint.Document = mdocPrint
+                mpvwPrint.Zoom = 1.0               ' 100%; AutoZoom makes the page too small to read
+            Case 2
+                subPrint()
+            Case 3
+                ActiveReports.Export.Pdf.PdfExport.Export(mdocPrint, gobjCommDB.mstrCSV_Write_File_Name)
+        End Select
         If gintPrintType = 2 OrElse gintPrintType = 3 Then Close()
     End Sub
 
-    ''' <summary>Prints without a progress dialog.</summary>
+    ''' <summary>Prints without a progress dialog. Mono (libgdiplus) misplaces text on its printer surface
+    ''' while lines and images are right, so the pages are rendered as images first and those images are printed.</summary>
     Private Sub subPrint()
-        subSetPrinter()
-        mdocPrint.PrintController = New StandardPrintController
-        If Type.GetType("Mono.Runtime") Is Nothing Then
-            mdocPrint.Print()
-            Return
-        End If
-        ' Mono (libgdiplus) misplaces text on its PostScript printer surface while lines and images are right,
-        ' so there the pages are rendered as images first and those images are printed.
         Dim pvc As New PagePreviewController
         mdocPrint.PrintController = pvc
         mdocPrint.Print()
@@ -207,14 +184,5 @@ Public Class mFrmRptPrint
             e.Graphics.Dispose()
         End Sub
     End Class
-
-    Protected Overrides Sub Dispose(disposing As Boolean)
-        If disposing Then
-            mdocPrint.Dispose()
-            mfntBody.Dispose()
-            mfntTitle.Dispose()
-        End If
-        MyBase.Dispose(disposing)
-    End Sub
 
 End Class

@@ -12,9 +12,6 @@ Namespace ActiveReports.Export.Pdf
 
         ''' <summary>Writes every page of document to strPath as a PDF file (one page per printed page).</summary>
         Public Shared Sub Export(ByVal document As PrintDocument, ByVal strPath As String)
-            If document Is Nothing Then Throw New ArgumentNullException(NameOf(document))
-            If String.IsNullOrEmpty(strPath) Then Throw New ArgumentException("PDF file name is empty", NameOf(strPath))
-
             Dim oldController As PrintController = document.PrintController
             Dim preview As New PagePreviewController
             Dim pages() As PreviewPageInfo
