@@ -50,7 +50,7 @@ Public Class DialogTests
 
     <Fact>
     Public Sub カレンダーで選んだ日が登録日付になり伝票に書かれる()
-        Dim frm = StartWithDefinition()
+        Dim frm = StartProgram()
         Answer(FormAnswer("mFrmMCalender", Sub(f As Object)
                                                Assert.Equal(Today, f.mclMCalender1.SelectionStart)
                                                Assert.Equal(Day.Sunday, f.mclMCalender1.FirstDayOfWeek)

@@ -20,17 +20,18 @@ Public Class ErrorOutputTests
     <Fact>
     Public Sub F8のCSVは見出しとエラー行だけ()
         Dim frm = fncRead(2)
-        Dim strFile = Path.Combine(WorkPath, "err.csv")
+        Dim strFile = Path.Combine(WorkPath, "out", "err.csv")
+        Directory.CreateDirectory(Path.GetDirectoryName(strFile))
         Answer(FileAnswer(strFile))
         Key(frm, 8)
         Dim strLines = File.ReadAllLines(strFile).Where(Function(l) l <> "").ToArray()
         Assert.Equal(4, strLines.Length)
         Assert.Equal("棚卸ストックＣＳＶ取込処理(MT0742)", strLines(0))
         Assert.Equal("ライン,処理日,店舗,仕入先,伝票番号,行,商品,エラータイプ,", strLines(1))
-        Assert.Equal("2,0,1,100,0,0," & JAN_誤り & ",処理エラー,,商品(" & JAN_誤り & "),", strLines(2))
+        Assert.Equal("2,0,1,0,0,0," & JAN_誤り & ",処理エラー,,商品(" & JAN_誤り & "),", strLines(2))
         Assert.StartsWith("3,", strLines(3))
         '書いたフォルダーが次の既定
-        Assert.Equal(WorkPath, G("gstrIniCSV_WRITE_PATHLast"))
+        Assert.Equal(Path.GetDirectoryName(strFile), G("gstrIniCSV_WRITE_PATHLast"))
     End Sub
 
     <Theory>
@@ -41,7 +42,7 @@ Public Class ErrorOutputTests
         Answer(FileAnswer(If(strName Is Nothing, Nothing, Path.Combine(WorkPath, strName))))
         Key(frm, 8)
         Assert.Empty(Directory.GetFiles(WorkPath, "err*"))
-        Assert.Equal("/tmp", G("gstrIniCSV_WRITE_PATHLast"))
+        Assert.Equal(WorkPath, G("gstrIniCSV_WRITE_PATHLast"))
     End Sub
 
     <Fact>

@@ -75,7 +75,7 @@ Public Class ImportTests
     <Fact>
     Public Sub F12で伝票が書かれ処理済みファイルへ移る()
         Sql("UPDATE SYSTM SET TADENGYO = 2")
-        Dim frm = StartWithDefinition()
+        Dim frm = StartProgram()
         Run(Sub() frm.txtSDATE.Text = "2026/11/30")
         Dim strFile = WriteCsv("a.csv", 1, 5,
                                "1,5," & JAN_本店 & ",3",

@@ -14,6 +14,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub 起動すると名称と担当者がヘッダーに出て画面定義が既定値で作られる()
+        File.Delete(DefinitionFile)
         Dim frm = StartProgram()
         Assert.True(frm.Visible)
         Assert.Equal("本部", HP(frm).mcntHP_NAME(1))
@@ -45,10 +46,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub 保存日数を過ぎた処理済みファイルだけが起動時に消える()
-        StartProgram()
-        CloseAll()
         Dim strOK As String = Path.Combine(WorkPath, "OK")
-        SetDefinition("Xml正常ファイル", strOK & ",OK_棚卸File,0030,000,00000,000,0000,0000,0000,")
         Directory.CreateDirectory(strOK)
         For Each strName In {"OK_棚卸File_古い.csv", "OK_棚卸File_新しい.csv", "別の古い.csv"}
             File.WriteAllText(Path.Combine(strOK, strName), "x")

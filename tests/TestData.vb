@@ -18,7 +18,8 @@ Public Module TestData
         End Using
     End Function
 
-    '各テストの前: 空のデータベースへ標準のマスタ、設定ファイル、定義ファイルなし、作業フォルダー空
+    '各テストの前: 空のデータベースへ標準のマスタ、設定ファイル、作業フォルダー空、画面定義は既定値で
+    '読込・処理済みのフォルダーだけ作業フォルダーにしたもの (ファイル選択が画像のあるフォルダーで開かないように)
     Public Sub Prepare()
         Sql("TRUNCATE SYSTM, TENPO, BUMON, MAKER, CLASSMF, SIIRE, HINBAN, TANTO, SNAME, TAXMF, SYOHN, TNATZ")
         Sql("INSERT INTO SYSTM VALUES (1, 1, 0)")
@@ -30,13 +31,25 @@ Public Module TestData
         Sql("INSERT INTO SYOHN (KAISYA, TENPO, CD, NAME, SIIRE, BUMON, DKIN, DKINS, UKIN, UKINS) VALUES" &
             " (1, 1, @P0, '本店の商品', 100, 10, 100, 110, 200, 220), (1, 0, @P1, '共通の商品', 100, 10, 50, 55, 80, 88)," &
             " (1, 0, @P2, '短縮の商品', 100, 10, 30, 33, 40, 44)", JAN_本店, JAN_共通, JAN_8)
-        File.WriteAllText(IniFile, File.ReadAllText(BinPath & "/INI.src/初期設定.xml") _
-            .Replace("Database=mt0742;", "Database=mt0742_test;") _
-            .Replace("/tmp/MT0742_LOG", WorkPath & "/LOG"))
-        File.Delete(DefinitionFile)
+        Dim subIni = Sub() File.WriteAllText(IniFile, File.ReadAllText(BinPath & "/INI.src/初期設定.xml") _
+                                 .Replace("Database=mt0742;", "Database=mt0742_test;") _
+                                 .Replace(">/tmp<", ">" & WorkPath & "<") _
+                                 .Replace("/tmp/MT0742_LOG", WorkPath & "/LOG"))
+        subIni()
         If Directory.Exists(WorkPath) Then Directory.Delete(WorkPath, True)
         Directory.CreateDirectory(WorkPath)
         ClearAnswers()
+        Dim strDefault As String = BinPath & "/INI.src/画面定義.xml"
+        If Not File.Exists(strDefault) Then
+            File.Delete(DefinitionFile)
+            StartProgram()
+            CloseAll()
+            SetDefinition("Xml読込ファイル", WorkPath & ",,0000,000,00000,000,0000,0000,0000,")
+            SetDefinition("Xml正常ファイル", Path.Combine(WorkPath, "OK") & ",OK_棚卸File,0030,000,00000,000,0000,0000,0000,")
+            File.Copy(DefinitionFile, strDefault)
+            subIni()
+        End If
+        File.Copy(strDefault, DefinitionFile, True)
     End Sub
 
     '取込ファイル: 3行目がヘッダー、5行目から明細 (店舗,棚番,JAN,数量)
@@ -48,7 +61,7 @@ Public Module TestData
         Return strFile
     End Function
 
-    '定義ファイルの項目 (例: Xml正常ファイル) を書き換える。ファイルは一度起動して作っておく
+    '定義ファイルの項目 (例: Xml正常ファイル) を書き換える
     Public Sub SetDefinition(ByVal strItem As String, ByVal strValue As String)
         Dim doc As New Xml.XmlDocument
         doc.Load(DefinitionFile)

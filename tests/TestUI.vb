@@ -6,6 +6,7 @@ Imports System.Threading
 Public Module TestUI
     Private ReadOnly mobjJobs As New Concurrent.BlockingCollection(Of Action)
     Private mthdUI As Thread
+    Private mblnStuck As Boolean
     Private ReadOnly mobjAnswers As New List(Of Func(Of Form, Boolean))
     Private ReadOnly mobjSeen As New HashSet(Of Form)
     Private ReadOnly mdicSince As New Dictionary(Of Form, Date)
@@ -29,7 +30,10 @@ Public Module TestUI
                          End Try
                          evtDone.Set()
                      End Sub)
-        If Not evtDone.Wait(TimeSpan.FromSeconds(120)) Then Throw New TimeoutException("UI の処理が終わらない")
+        If mblnStuck OrElse Not evtDone.Wait(TimeSpan.FromSeconds(120)) Then
+            mblnStuck = True
+            Throw New TimeoutException("UI の処理が終わらない")
+        End If
         If objErr IsNot Nothing Then Throw New Exception(objErr.Message, objErr)
     End Sub
 
@@ -249,11 +253,8 @@ Public Module TestImport
         Return CType(G("gudtTNATZ"), Array).GetValue(intLine)
     End Function
 
-    '画面定義を書き換えて起動し直す (項目と値の組)。処理済みファイルのフォルダーはいつも作業フォルダーの OK
+    '画面定義の項目を書き換えて起動する (項目と値の組)
     Public Function StartWithDefinition(ByVal ParamArray strItems() As String) As MT0742.mFrmMT0742
-        StartProgram()
-        CloseAll()
-        SetDefinition("Xml正常ファイル", Path.Combine(WorkPath, "OK") & ",OK_棚卸File,0030,000,00000,000,0000,0000,0000,")
         For i As Integer = 0 To strItems.Length - 1 Step 2
             SetDefinition(strItems(i), strItems(i + 1))
         Next
