@@ -36,14 +36,6 @@ Namespace NnsTextBox
             If NnsSelAll Then Me.SelectAll()
         End Sub
 
-        '日付モードは数字と制御文字のみ受け付ける
-        Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
-            MyBase.OnKeyPress(e)
-            If NnsMode = USE_MODE.DATE AndAlso Not Char.IsControl(e.KeyChar) AndAlso Not Char.IsDigit(e.KeyChar) Then
-                e.Handled = True
-            End If
-        End Sub
-
         'Enter キーで次の入力域へ
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
             MyBase.OnKeyDown(e)
@@ -71,10 +63,6 @@ Namespace NnsTextBox
 
         Private Function fncDate_Check(ByVal strDigits As String) As Boolean
             Dim dtmWork As DateTime
-            If strDigits.Length <> 8 Then Return False
-            For Each c As Char In strDigits
-                If c < "0"c OrElse c > "9"c Then Return False
-            Next
             Return DateTime.TryParseExact(strDigits, "yyyyMMdd", Globalization.CultureInfo.InvariantCulture,
                                           Globalization.DateTimeStyles.None, dtmWork)
         End Function

@@ -71,34 +71,14 @@ Namespace frmMASTER_GET
             lvwList.Focus()
         End Sub
 
-        '一覧の読込
+        '一覧の読込 (14:担当者)
         Private Sub subList_Set()
-            Dim strSQL As String = ""
             lvwList.Items.Clear()
-            Select Case mintInMaster
-                Case 14
-                    Me.Text = "担当者一覧"
-                    strSQL = "SELECT CD, NAME FROM TANTO WHERE KAISYA = @KAISYA ORDER BY CD"
-                Case Else
-                    Me.Text = "マスタ一覧"
-                    Exit Sub
-            End Select
-            If mcnnMate Is Nothing Then Exit Sub
-            Try
-                If mcnnMate.State <> ConnectionState.Open Then mcnnMate.Open()
-                Using cmd As New NpgsqlCommand(strSQL, mcnnMate)
-                    cmd.Parameters.Add(New NpgsqlParameter("KAISYA", mintInKaisya))
-                    Using rdr As NpgsqlDataReader = cmd.ExecuteReader()
-                        While rdr.Read()
-                            Dim itm As New ListViewItem(CLng(rdr(0)).ToString())
-                            itm.SubItems.Add(If(rdr.IsDBNull(1), "", rdr(1).ToString()))
-                            lvwList.Items.Add(itm)
-                        End While
-                    End Using
-                End Using
-            Catch ex As Exception
-                MsgBox("一覧の読込に失敗しました。" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation)
-            End Try
+            If mintInMaster <> 14 Then Exit Sub
+            Me.Text = "担当者一覧"
+            For Each objRow As DataRow In clsMasterBase.fncSQL_Select(mcnnMate, "SELECT CD, NAME FROM TANTO WHERE KAISYA = @P0 ORDER BY CD", mintInKaisya).Rows
+                lvwList.Items.Add(New ListViewItem(New String() {CStr(objRow("CD")), CStr(objRow("NAME"))}))
+            Next
             If lvwList.Items.Count > 0 Then
                 lvwList.Items(0).Selected = True
                 lvwList.Items(0).Focused = True

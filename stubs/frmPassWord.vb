@@ -55,16 +55,6 @@ Namespace frmPassWord
             Me.DialogResult = DialogResult.Cancel
         End Sub
 
-        '×ボタン等で閉じられた場合も破棄せず隠す（再利用のため）
-        Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
-            MyBase.OnFormClosing(e)
-            If Me.DialogResult <> DialogResult.OK Then mintPassWord = 0
-            If Not Me.Modal AndAlso e.CloseReason = CloseReason.UserClosing Then
-                e.Cancel = True
-                Me.Hide()
-            End If
-        End Sub
-
     End Class
 
 End Namespace

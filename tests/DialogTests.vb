@@ -1,14 +1,6 @@
 'ジョブ9～13: F3 中止、Shift+F1 担当者、登録日付のカレンダー、Shift+F5 設定、F1 終了
 Public Class DialogTests
-    Implements IDisposable
-
-    Public Sub New()
-        Prepare()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        CloseAll()
-    End Sub
+    Inherits ProgramTest
 
     '担当者一覧で lngCD を選ぶ (Nothing なら取消)
     Private Function fncPick(ByVal lngCD As Long?) As Func(Of Form, Boolean)

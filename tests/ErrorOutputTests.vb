@@ -1,14 +1,6 @@
 'ジョブ5～8: エラー行の一覧を F5 画面、F6 印刷、F7 PDF、F8 CSV に出す
 Public Class ErrorOutputTests
-    Implements IDisposable
-
-    Public Sub New()
-        Prepare()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        CloseAll()
-    End Sub
+    Inherits ProgramTest
 
     '正常 1 行とエラー intErr 行を読んだ画面
     Private Function fncRead(ByVal intErr As Integer) As MT0742.mFrmMT0742

@@ -1,14 +1,6 @@
 'ジョブ2～4: F11 検索、F10 読込とチェック、F12 実行
 Public Class ImportTests
-    Implements IDisposable
-
-    Public Sub New()
-        Prepare()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        CloseAll()
-    End Sub
+    Inherits ProgramTest
 
     <Fact>
     Public Sub F11で選んだファイルが取込ファイルに出てF10が使える()

@@ -1,14 +1,6 @@
 'ジョブ3・4 が拠るルール: ヘッダーのチェック、既存の棚卸、項目のチェック、マスタのチェック、税の計算と端数
 Public Class RuleTests
-    Implements IDisposable
-
-    Public Sub New()
-        Prepare()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        CloseAll()
-    End Sub
+    Inherits ProgramTest
 
     <Theory>
     <InlineData("売上データ,店舗,1,棚番,5,コメント,x,件数,1", "棚卸ストックのファイルではありません。")>

@@ -1,14 +1,6 @@
 '取込の二つの誤り (ファイルの仕入先が商品マスタで上書きされる、非課税の行に税が付く) の確認
 Public Class SlipTests
-    Implements IDisposable
-
-    Public Sub New()
-        Prepare()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        CloseAll()
-    End Sub
+    Inherits ProgramTest
 
     Private Sub subF12(ByVal frm As Form)
         Answer(MsgAnswer("実行処理を終了しました。", DialogResult.OK))

@@ -69,3 +69,16 @@ Public Module TestData
         doc.Save(DefinitionFile)
     End Sub
 End Module
+
+'各テストの前に Prepare、後に開いている画面を閉じる
+Public MustInherit Class ProgramTest
+    Implements IDisposable
+
+    Public Sub New()
+        Prepare()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CloseAll()
+    End Sub
+End Class
