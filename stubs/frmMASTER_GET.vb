@@ -36,7 +36,6 @@ Namespace frmMASTER_GET
             Me.MaximizeBox = False
             Me.MinimizeBox = False
             Me.ShowInTaskbar = False
-            Me.KeyPreview = True
 
             lvwList = New ListView With {.Name = "lvwList", .View = View.Details, .FullRowSelect = True,
                 .MultiSelect = False, .HideSelection = False, .GridLines = True,
@@ -91,20 +90,6 @@ Namespace frmMASTER_GET
             mlngOutCD = CLng(lvwList.SelectedItems(0).Text)
             mblnOutFlag = True
             Me.DialogResult = DialogResult.OK
-        End Sub
-
-        'Enter:決定  Esc:取消
-        Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
-            MyBase.OnKeyDown(e)
-            Select Case e.KeyCode
-                Case Keys.Return
-                    e.Handled = True
-                    subOK_Click(Me, EventArgs.Empty)
-                Case Keys.Escape
-                    e.Handled = True
-                    mblnOutFlag = False
-                    Me.DialogResult = DialogResult.Cancel
-            End Select
         End Sub
 
     End Class
