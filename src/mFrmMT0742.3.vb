@@ -129,10 +129,13 @@ Partial Public Class mFrmMT0742
         ' This re-reads the global code so the header only shows a code that subTANTO_OK accepted.
         ' A code picked in the list but refused by the password check is discarded here.
         CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")
-        ' Startup repeats the staff check until the header holds a code above zero. blnCheck is
-        ' False, so no password is asked at this point.
+        ' Startup repeats the staff check until a staff is accepted. blnCheck is False, so no
+        ' password is asked at this point. A code refused by the password is discarded each round,
+        ' and a list cancelled without a pick ends the program.
         Do While CLng(CntHP.mcntHP_NAME(8)) <= 0
             Call subTANTO_Get(False)
+            If CLng(CntHP.mcntHP_NAME(8)) <= 0 Then Me.Close() : Exit Sub
+            CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")
         Loop
 
         CntHP.mcntHP_Disp()
@@ -195,6 +198,11 @@ Partial Public Class mFrmMT0742
                 Me.Close()
 
             Case 3
+                ' A file held since F10 is let go, so the same file can be read again.
+                If gblnRead_File_Lock Then
+                    Fs_READ.Close()
+                    gblnRead_File_Lock = False
+                End If
                 Call sub画面初期化()
 
             Case 5 'エラー表示
@@ -240,9 +248,9 @@ Partial Public Class mFrmMT0742
                 End If
 
             Case 8 'ETRR_CSV
-                Call subＣＳＶ書出処理()
                 CntFP.mcntFPstrMsg = ""
                 CntFP.cntsubFP_Disp(5)
+                Call subＣＳＶ書出処理()
 
             Case 10 '読込
                 If FncCSV読込処理() = False Then
@@ -253,7 +261,7 @@ Partial Public Class mFrmMT0742
                     lblNG_CO.Text = Format(gintNG_Co, "#0")
 
                     Fkey(1) = True
-                    Fkey(3) = False
+                    Fkey(3) = True
                     ' Error view, print, PDF and CSV are only enabled when there is at least one
                     ' warning or rejected row. With 10 good, 0 warning and 0 rejected rows they
                     ' stay off.
@@ -546,9 +554,9 @@ Partial Public Class mFrmMT0742
             End Select
 
             ' Slashes are removed and the text becomes an 8-digit number, which "0000/00/00"
-            ' slashes again. CInt throws if the text is empty or not numeric.
-            If IsDate(Format(CInt(Replace(txtSDATE.Text, "/", "")), "0000/00/00")) Then
-                .mclMCalender1.SelectionEnd = CDate(Format(Format(CInt(Replace(txtSDATE.Text, "/", "")), "0000/00/00"), ""))
+            ' slashes again. Val gives 0 for empty or non-numeric text, which is no date.
+            If IsDate(Format(Val(Replace(txtSDATE.Text, "/", "")), "0000/00/00")) Then
+                .mclMCalender1.SelectionEnd = CDate(Format(Format(Val(Replace(txtSDATE.Text, "/", "")), "0000/00/00"), ""))
             Else
                 ' gintSTART_Date is held in the same 8-digit form as the text box.
                 .mclMCalender1.SelectionEnd = CDate(Format(gintSTART_Date, "0000/00/00"))

@@ -456,10 +456,12 @@ FncCSV_Write_Exit:
                     Else
                         strData = "0"
                     End If
+                    Call FncFncCSV_Data_Set(intLine, intXml, strData)
 
                 Else
                     Call FncFncCSV_Data_Set(intLine, 90, "1")
                     Call FncFncCSV_Data_Set(intLine, 91, strrName & "(Nu)")
+                    FncCSV_Data_Check_Main = False
                 End If
 
             Else
@@ -474,14 +476,17 @@ FncCSV_Write_Exit:
                         Else
                             Call FncFncCSV_Data_Set(intLine, 90, "1")
                             Call FncFncCSV_Data_Set(intLine, 91, strrName & "(B)")
+                            FncCSV_Data_Check_Main = False
                         End If
                     Else
                         Call FncFncCSV_Data_Set(intLine, 90, "1")
                         Call FncFncCSV_Data_Set(intLine, 91, strrName & "(Z)")
+                        FncCSV_Data_Check_Main = False
                     End If
                 Else
                     Call FncFncCSV_Data_Set(intLine, 90, "1")
                     Call FncFncCSV_Data_Set(intLine, 91, strrName & "(N)")
+                    FncCSV_Data_Check_Main = False
                 End If
             End If
         End With
@@ -520,7 +525,7 @@ FncCSV_Write_Exit:
         '             : False　 ：　不許可
         '   機能説明  : ゼロ許可チェック
         '   引数      : strData  : ﾃﾞｰﾀ
-        '             : intZero : ゼロ許可(0:不許可、１：許可)
+        '             : intZero : ゼロ許可(0:許可、１：不許可)
         '   備考      : 
         '===============================================================================
 

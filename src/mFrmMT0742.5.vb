@@ -334,9 +334,9 @@ Partial Public Class mFrmMT0742
         With gudtTNATZ(intline)
 
             If intDKIN_F = 0 Then
-                If intDKEI_F = 1 Then
+                If intDKEI_F = 1 And .mdecKOSU <> 0 Then
                     ' A unit price is derived from a supplied total, e.g. total 600 / count 4 =
-                    ' 150. A count of zero would divide by zero here.
+                    ' 150. With a count of zero the master price is kept.
                     .mdecDKIN = .mdecDKEI / .mdecKOSU
                     intDKIN_F = 1
                 Else
@@ -345,7 +345,7 @@ Partial Public Class mFrmMT0742
             End If
 
             If intDKINS_F = 0 Then
-                If intDKEIS_F = 1 Then
+                If intDKEIS_F = 1 And .mdecKOSU <> 0 Then
                     .mdecDKINS = .mdecDKEIS / .mdecKOSU
                     intDKINS_F = 1
                 Else
@@ -378,7 +378,7 @@ Partial Public Class mFrmMT0742
 
 
             If intUKIN_F = 0 Then
-                If intUKEI_F = 1 Then
+                If intUKEI_F = 1 And .mdecKOSU <> 0 Then
                     .mdecUKIN = .mdecUKEI / .mdecKOSU
                     intUKIN_F = 1
                 Else
@@ -387,7 +387,7 @@ Partial Public Class mFrmMT0742
             End If
 
             If intUKINS_F = 0 Then
-                If intUKEIS_F = 1 Then
+                If intUKEIS_F = 1 And .mdecKOSU <> 0 Then
                     .mdecUKINS = .mdecUKEIS / .mdecKOSU
                     intUKINS_F = 1
                 Else
@@ -421,12 +421,12 @@ Partial Public Class mFrmMT0742
     ''' </summary>
     Private Function FncFile_Check() As Boolean
         Dim rtn As Boolean = True
+        Dim txtFile As StreamReader = Nothing
 
         If File.Exists(gstrReadFile) = True Then
             Try
 
                 Dim strDataBuff As String
-                Dim txtFile As StreamReader
                 Dim Ary_Buff() As String
 
                 ' Opening for ReadWrite and closing again makes a locked or read-only file fail
@@ -485,6 +485,7 @@ Partial Public Class mFrmMT0742
                 rtn = FncFile_Check_Sub(intMax)
 
             Catch exp As Exception
+                If txtFile IsNot Nothing Then txtFile.Close()
                 If gblnAutoRun = False Then
                     MsgBox("読込ファイルは異常です。")
                     gobjCommDB.psbログ出力("読込ファイルは異常です。")

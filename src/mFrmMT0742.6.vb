@@ -298,10 +298,9 @@ Partial Public Class mFrmMT0742
                 End If
             End If
 
-            ' This test applies to every index, including the fixed-file entries from 201
-            ' upward. With the defaults, gintMax_SITZMcolam ends at 4, from the 数量 column 004.
-            ' 正常ファイル has flag 30 but column 0, so it does not raise the maximum.
-            If .intFlag > 0 Then If .intColam > gintMax_SITZMcolam Then gintMax_SITZMcolam = .intColam
+            ' Like the test above, this leaves out the fixed-file entries from 201 upward. With the
+            ' defaults, gintMax_SITZMcolam ends at 4, from the 数量 column 004.
+            If intI < 100 And .intFlag > 0 Then If .intColam > gintMax_SITZMcolam Then gintMax_SITZMcolam = .intColam
         End With
 
     End Sub

@@ -454,8 +454,9 @@ Fnc実行処理_Err:
             CntFP.cntsubFP_Disp(6)
         Next
 
-        ' The slip still buffered after the loop has not been written yet.
-        If gintWriteLine > 0 Then
+        ' The slip still buffered after the loop has not been written yet. After a failed write it
+        ' is not written, and the failure stands.
+        If blnReturn = True And gintWriteLine > 0 Then
             blnReturn = FncTNAT_Write()
             SubData_New()
         End If

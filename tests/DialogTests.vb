@@ -41,15 +41,49 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub 担当者が無ければ受け付けるまで一覧が開き取消で起動を終える()
+        File.WriteAllText(IniFile, File.ReadAllText(IniFile).Replace("<Xml担当者>00001<", "<Xml担当者>00000<"))
+        'パスワードで断られた担当者は残らず、二度目の後も一覧が開く
+        For i = 1 To 2
+            Answer(fncPick(2))
+            Answer(fncPassWord("1111"))
+            Answer(MsgAnswer("パスワードが違います", DialogResult.OK))
+            Answer(fncPick(Nothing))
+        Next
+        Answer(fncPick(1))
+        Dim frm = StartProgram()
+        Assert.Equal("1", HP(frm).mcntHP_NAME(8))
+        Assert.Equal(1L, G("glngIni担当者"))
+        CloseAll()
+
+        File.WriteAllText(IniFile, File.ReadAllText(IniFile).Replace("<Xml担当者>00001<", "<Xml担当者>00000<"))
+        Answer(fncPick(Nothing))
+        Answer(fncPick(Nothing))
+        frm = StartProgram()
+        Assert.True(frm.IsDisposed OrElse Not frm.Visible)
+    End Sub
+
+    <Fact>
     Public Sub カレンダーで選んだ日が登録日付になり伝票に書かれる()
         Dim frm = StartProgram()
+        Dim subDoubleClick = Sub() Run(Sub() GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm.txtSDATE, {EventArgs.Empty}))
+        '登録日付に数字でない字があっても開き、今日を選んでいる
+        Dim blnOpen As Boolean
+        Run(Sub() frm.txtSDATE.Text = "2026122a")
+        Answer(FormAnswer("mFrmMCalender", Sub(f As Object)
+                                               blnOpen = f.mclMCalender1.SelectionStart = Today
+                                               f.Close()
+                                           End Sub))
+        subDoubleClick()
+        Assert.True(blnOpen)
         Answer(FormAnswer("mFrmMCalender", Sub(f As Object)
                                                Assert.Equal(Today, f.mclMCalender1.SelectionStart)
                                                Assert.Equal(Day.Sunday, f.mclMCalender1.FirstDayOfWeek)
                                                f.mclMCalender1.SetDate(#12/24/2026#)
                                                f.btn決定.PerformClick()
                                            End Sub))
-        Run(Sub() GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm.txtSDATE, {EventArgs.Empty}))
+        Run(Sub() frm.txtSDATE.Text = Format(Today, "yyyy/MM/dd"))
+        subDoubleClick()
         Assert.Equal("2026/12/24", frm.txtSDATE.Text)
         ReadFile(frm, WriteCsv("a.csv", 1, 5, "1,5," & JAN_本店 & ",3"))
         Answer(MsgAnswer("実行処理を終了しました。", DialogResult.OK))

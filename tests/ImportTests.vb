@@ -96,4 +96,17 @@ Public Class ImportTests
         Assert.Equal(9, File.ReadAllLines(strOK).Length)
         Assert.False(FP(frm).mcntFPintF_FUNC(12))
     End Sub
+
+    <Fact>
+    Public Sub F12で書けない伝票があればエラーで終わり読込ファイルは残る()
+        Dim frm = StartProgram()
+        '店舗 1 の伝票は売価合計 (200×9999999999) が列に入らず書けない。店舗 2 の伝票はその後に残る
+        Dim strFile = WriteCsv("a.csv", 1, 5, "1,5," & JAN_本店 & ",9999999999", "2,5," & JAN_共通 & ",1")
+        ReadFile(frm, strFile)
+        Answer(MsgAnswer("実行中にエラーが発生しました。", DialogResult.OK))
+        Key(frm, 12)
+        Assert.Contains("実行中にエラーが発生しました。", Messages)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM TNATZ").Rows(0)(0))
+        Assert.True(File.Exists(strFile))
+    End Sub
 End Class

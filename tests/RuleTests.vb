@@ -50,6 +50,16 @@ Public Class RuleTests
         Assert.Equal("1", Lbl(frm, "lblOK_Co"))
     End Sub
 
+    <Fact>
+    Public Sub 数量がゼロなら合計から単価を出さずマスタの単価のまま()
+        Dim frm = StartWithDefinition("Xml数量", "Dummy,数量,0001,004,00000,001,0000,0010,1,",
+                                      "Xml原価合計", "Dummy,原価合計税抜,0001,005,00000,001,0000,0009,0,")
+        ReadFile(frm, WriteCsv("a.csv", 1, 5, "1,5," & JAN_本店 & ",0,600", "1,5," & JAN_本店 & ",4,600"))
+        Assert.Equal("2", Lbl(frm, "lblOK_Co"))
+        Assert.Equal({100D, 150D}, {CDec(Row(1).mdecDKIN), CDec(Row(2).mdecDKIN)})
+        Assert.Equal(600D, CDec(Row(1).mdecDKEI))
+    End Sub
+
     <Theory>
     <InlineData(0, "110.05,110.01", "100.90,100.05")>
     <InlineData(1, "110.06,110.01", "100.91,100.05")>
