@@ -1,4 +1,4 @@
-'ジョブ9～13: F3 中止、Shift+F1 担当者、登録日付のカレンダー、Shift+F5 設定、F1 終了
+'F3 中止、Shift+F1 担当者、登録日付のカレンダー、Shift+F5 設定、F1 終了
 Public Class DialogTests
     Inherits ProgramTest
 

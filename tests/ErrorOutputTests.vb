@@ -1,4 +1,4 @@
-'ジョブ5～8: エラー行の一覧を F5 画面、F6 印刷、F7 PDF、F8 CSV に出す
+'エラー行の一覧を F5 画面、F6 印刷、F7 PDF、F8 CSV に出す
 Public Class ErrorOutputTests
     Inherits ProgramTest
 

@@ -1,4 +1,4 @@
-'ジョブ2～4: F11 検索、F10 読込とチェック、F12 実行
+'F11 検索、F10 読込とチェック、F12 実行
 Public Class ImportTests
     Inherits ProgramTest
 

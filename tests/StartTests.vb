@@ -1,4 +1,4 @@
-'ジョブ1: 起動 (設定、データベース、画面定義、ヘッダー、担当者、処理済みファイルの削除)
+'起動 (設定、データベース、画面定義、ヘッダー、担当者、処理済みファイルの削除)
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class StartTests
