@@ -17,20 +17,6 @@ Partial Public Class mFrmMT0742
 
         '   変数宣言
         Dim strTemp As String
-        Dim strArr(8) As String
-
-        Dim i As Integer
-        Dim intMei As Integer
-
-        intMei = 1
-        strArr(1) = gudt帳票ヘッダー項目Data(intMei).mstrHeaderNm1
-        strArr(2) = gudt帳票ヘッダー項目Data(intMei).mstrHeaderNm2
-        strArr(3) = gudt帳票ヘッダー項目Data(intMei).mstrHeaderNm3
-        strArr(4) = gudt帳票ヘッダー項目Data(intMei).mstrHeaderNm4
-        strArr(5) = gudt帳票ヘッダー項目Data(intMei).mstrHeaderNm5
-        strArr(6) = gudt帳票ヘッダー項目Data(intMei).mstrHeaderNm6
-        strArr(7) = gudt帳票ヘッダー項目Data(intMei).mstrHeaderNm7
-        strArr(8) = gudt帳票ヘッダー項目Data(intMei).mstrHeaderNm8
 
         strTemp = ""
         With gudt帳票ヘッダー項目Data(0)
@@ -245,7 +231,6 @@ FncCSV_Write_Exit:
 
         '   変数宣言
         Dim strState As String
-        Dim strData() As String
 
         Dim intFree As Integer
         Dim intFree2 As Integer
@@ -261,7 +246,6 @@ FncCSV_Write_Exit:
         gintOK_Co = 0
         gintOKNG_Co = 0
         gintNG_Co = 0
-        intFree = 0
 
         ReDim gudtTNATZ(0)
 
@@ -275,8 +259,6 @@ FncCSV_Write_Exit:
         Do Until SR.Peek() = -1
 
             strState = SR.ReadLine()
-
-            strData = Split(strState, ",")
 
             intFree2 = intFree2 + 1
 
@@ -329,26 +311,10 @@ FncCSV_Write_Exit:
 
         '   変数宣言
 
-        Dim intLen As Integer
-        Dim intZERO As Integer
-        Dim intByte As Integer
-        Dim intNull As Integer
-        Dim strWORK As String
-
-
         Dim intXml As Integer
         Dim intColam As Integer
 
         Dim arrWork() As String
-        Dim intSIIRE As Integer
-
-        Dim strForm As String
-        Dim strTime As String
-
-        Dim arrwork2() As String
-        Dim work0 As Object
-        Dim intLoop As Integer
-        Dim intKETA As Integer
 
         FncCSV_Data_処理 = True
 

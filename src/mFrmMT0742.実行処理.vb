@@ -8,13 +8,11 @@ Partial Public Class mFrmMT0742
     Inherits System.Windows.Forms.Form
 
     Private Sub subBUMON_Data_GET(ByVal intline As Integer)
-        Dim intBUMON As Integer
-        intBUMON = gudtTNATZ(intline).mintBUMON
         '部門データ取得
         With gobjBumon
             .sub部門_Clear_All()
             .mudtBUMON(0).mintKAISYA = gintIni会社
-            .mudtBUMON(0).mintCD = intBUMON
+            .mudtBUMON(0).mintCD = gudtTNATZ(intline).mintBUMON
             ' When the department is found, its purchase tax value replaces the line's tax kind
             ' whatever the old value was. When it is not found, the tax kind is left as it is.
             If .fnc部門_get() = True Then
@@ -29,16 +27,11 @@ Partial Public Class mFrmMT0742
     End Sub
 
     Private Sub subSyohn_Data_GET(ByVal intLine As Integer)
-        Dim intTENPO As Integer
-        Dim intSYOHN As Long
-        intTENPO = gudtTNATZ(intLine).mintTENPO
-        intSYOHN = gudtTNATZ(intLine).mlngJAN
-
         With gobjSyohn
             .sub商品_Clear_All()
             .mudtSYOHN(0).mintKAISYA = gintIni会社
-            .mudtSYOHN(0).mintTENPO = intTENPO
-            .mudtSYOHN(0).mlngCD = intSYOHN
+            .mudtSYOHN(0).mintTENPO = gudtTNATZ(intLine).mintTENPO
+            .mudtSYOHN(0).mlngCD = gudtTNATZ(intLine).mlngJAN
 
             If .fnc商品_get = True Then '店コードを指定しているのなら、その店の商品マスタのデータ有
                 subSyohn_Data_Set(intLine)
@@ -55,60 +48,57 @@ Partial Public Class mFrmMT0742
     End Sub
 
     Private Sub subSyohn_Data_Set(ByVal intline As Integer)
-        Dim intdate As Integer
-
-        intdate = intline
 
         ' Each field is taken from the product master only when its item flag is 0. A nonzero flag
         ' keeps the file's value. The supplier also needs gintKoteiSiire to be 0.
         If gintKoteiSiire = 0 AndAlso gudt項目Data(14).intFlag = 0 Then
-            gudtTNATZ(intdate).mintSIIRE = gobjSyohn.mudtSYOHN(0).mintSIIRE
+            gudtTNATZ(intline).mintSIIRE = gobjSyohn.mudtSYOHN(0).mintSIIRE
         End If
 
         If gudt項目Data(13).intFlag = 0 Then
-            gudtTNATZ(intdate).mlngTANTO = gobjSyohn.mudtSYOHN(0).mlngTANTO
+            gudtTNATZ(intline).mlngTANTO = gobjSyohn.mudtSYOHN(0).mlngTANTO
         End If
 
         If gudt項目Data(15).intFlag = 0 Then
-            gudtTNATZ(intdate).mintMaker = gobjSyohn.mudtSYOHN(0).mintMAKER
+            gudtTNATZ(intline).mintMaker = gobjSyohn.mudtSYOHN(0).mintMAKER
         End If
 
         If gudt項目Data(16).intFlag = 0 Then
-            gudtTNATZ(intdate).mintBUMON = gobjSyohn.mudtSYOHN(0).mintBUMON
+            gudtTNATZ(intline).mintBUMON = gobjSyohn.mudtSYOHN(0).mintBUMON
         End If
 
         If gudt項目Data(18).intFlag = 0 Then
-            gudtTNATZ(intdate).mintITAK = gobjSyohn.mudtSYOHN(0).mintITAK
+            gudtTNATZ(intline).mintITAK = gobjSyohn.mudtSYOHN(0).mintITAK
         End If
 
         If gudt項目Data(38).intFlag = 0 Then
-            gudtTNATZ(intdate).mstrHINBAN = gobjSyohn.mudtSYOHN(0).mstrHINBAN
+            gudtTNATZ(intline).mstrHINBAN = gobjSyohn.mudtSYOHN(0).mstrHINBAN
         End If
 
         If gudt項目Data(39).intFlag = 0 Then
-            gudtTNATZ(intdate).mintCOLONO = gobjSyohn.mudtSYOHN(0).mintCOLONO
+            gudtTNATZ(intline).mintCOLONO = gobjSyohn.mudtSYOHN(0).mintCOLONO
         End If
 
         If gudt項目Data(40).intFlag = 0 Then
-            gudtTNATZ(intdate).mintSIZENO = gobjSyohn.mudtSYOHN(0).mintSIZENO
+            gudtTNATZ(intline).mintSIZENO = gobjSyohn.mudtSYOHN(0).mintSIZENO
         End If
 
         If gudt項目Data(41).intFlag = 0 Then
-            gudtTNATZ(intdate).mintKISETU = gobjSyohn.mudtSYOHN(0).mintKISETU
+            gudtTNATZ(intline).mintKISETU = gobjSyohn.mudtSYOHN(0).mintKISETU
         End If
 
         If gudt項目Data(42).intFlag = 0 Then
-            gudtTNATZ(intdate).mstrCOLOR = gobjSyohn.mudtSYOHN(0).mstrCOLOR
+            gudtTNATZ(intline).mstrCOLOR = gobjSyohn.mudtSYOHN(0).mstrCOLOR
         End If
 
         If gudt項目Data(43).intFlag = 0 Then
-            gudtTNATZ(intdate).mstrSSIZE = gobjSyohn.mudtSYOHN(0).mstrSSIZE
+            gudtTNATZ(intline).mstrSSIZE = gobjSyohn.mudtSYOHN(0).mstrSSIZE
         End If
 
         '税区分
         If gudt項目Data(19).intFlag = 0 Then
             ' The sales tax value of the product becomes the line's tax kind.
-            gudtTNATZ(intdate).mintTAXKUBN = gobjSyohn.mudtSYOHN(0).mintURITAX
+            gudtTNATZ(intline).mintTAXKUBN = gobjSyohn.mudtSYOHN(0).mintURITAX
         End If
 
     End Sub
@@ -508,21 +498,18 @@ Fnc実行処理_Main_Err:
 
     Private Function FncWrite_Item_main(ByVal intLine As Integer) As Boolean
         Dim blnReturn As Boolean
-        Dim intdate As Integer
 
         blnReturn = True
 
-        intdate = intLine
-
-        gintGYO = gudtTNATZ(intdate).mintGYO
-        gintData_TENPO = gudtTNATZ(intdate).mintTENPO
-        gintData_KUBN = gudtTNATZ(intdate).mintKUBN
-        gintData_DENP = gudtTNATZ(intdate).mintDENP
+        gintGYO = gudtTNATZ(intLine).mintGYO
+        gintData_TENPO = gudtTNATZ(intLine).mintTENPO
+        gintData_KUBN = gudtTNATZ(intLine).mintKUBN
+        gintData_DENP = gudtTNATZ(intLine).mintDENP
 
         ' A slip is closed before adding this line when the line number is 999 or the buffer
         ' already holds gintTADENGYO lines. With gintTADENGYO = 10, the eleventh line starts a new
         ' slip.
-        If gudtTNATZ(intdate).mintGYO = 999 Or gintWriteLine > gintTADENGYO - 1 Then
+        If gudtTNATZ(intLine).mintGYO = 999 Or gintWriteLine > gintTADENGYO - 1 Then
             blnReturn = FncTNAT_Write()
             SubData_New()
             SubTNAT_Syori(intLine)
@@ -579,60 +566,57 @@ FncWrite_Item_main_Err:
     End Sub
 
     Private Sub subTNAT_Set(ByVal intLine As Integer)
-        Dim intdate As Integer
 
         ' gintWriteLine is raised before this call, so gudtM is 1-based and element 0 stays at its
         ' defaults. Three lines give a Length of 4.
         ReDim Preserve gudtM(gintWriteLine)
 
-        intdate = intLine
+        gudtM(gintWriteLine).intLine = gudtTNATZ(intLine).mintGYO
+        gudtM(gintWriteLine).intSDATE = gudtTNATZ(intLine).mintSDATE
+        gudtM(gintWriteLine).intSTIME = gudtTNATZ(intLine).mintSTIME
 
-        gudtM(gintWriteLine).intLine = gudtTNATZ(intdate).mintGYO
-        gudtM(gintWriteLine).intSDATE = gudtTNATZ(intdate).mintSDATE
-        gudtM(gintWriteLine).intSTIME = gudtTNATZ(intdate).mintSTIME
+        gudtM(gintWriteLine).intTANA = gudtTNATZ(intLine).mintTANA
+        gudtM(gintWriteLine).lngTANTO = gudtTNATZ(intLine).mlngTANTO
 
-        gudtM(gintWriteLine).intTANA = gudtTNATZ(intdate).mintTANA
-        gudtM(gintWriteLine).lngTANTO = gudtTNATZ(intdate).mlngTANTO
-
-        gudtM(gintWriteLine).intSIIRE = gudtTNATZ(intdate).mintSIIRE
-        gudtM(gintWriteLine).intMAKER = gudtTNATZ(intdate).mintMaker
-        gudtM(gintWriteLine).intBUMON = gudtTNATZ(intdate).mintBUMON
-        gudtM(gintWriteLine).lngJAN = gudtTNATZ(intdate).mlngJAN
-        gudtM(gintWriteLine).intITAK = gudtTNATZ(intdate).mintITAK
-        gudtM(gintWriteLine).intTAXKUBN = gudtTNATZ(intdate).mintTAXKUBN
+        gudtM(gintWriteLine).intSIIRE = gudtTNATZ(intLine).mintSIIRE
+        gudtM(gintWriteLine).intMAKER = gudtTNATZ(intLine).mintMaker
+        gudtM(gintWriteLine).intBUMON = gudtTNATZ(intLine).mintBUMON
+        gudtM(gintWriteLine).lngJAN = gudtTNATZ(intLine).mlngJAN
+        gudtM(gintWriteLine).intITAK = gudtTNATZ(intLine).mintITAK
+        gudtM(gintWriteLine).intTAXKUBN = gudtTNATZ(intLine).mintTAXKUBN
 
         '数量・金額
-        gudtM(gintWriteLine).decKOSU = gudtTNATZ(intdate).mdecKOSU
-        gudtM(gintWriteLine).decDKIN = gudtTNATZ(intdate).mdecDKIN
-        gudtM(gintWriteLine).decDKINS = gudtTNATZ(intdate).mdecDKINS
-        gudtM(gintWriteLine).decUKIN = gudtTNATZ(intdate).mdecUKIN
-        gudtM(gintWriteLine).decUKINS = gudtTNATZ(intdate).mdecUKINS
+        gudtM(gintWriteLine).decKOSU = gudtTNATZ(intLine).mdecKOSU
+        gudtM(gintWriteLine).decDKIN = gudtTNATZ(intLine).mdecDKIN
+        gudtM(gintWriteLine).decDKINS = gudtTNATZ(intLine).mdecDKINS
+        gudtM(gintWriteLine).decUKIN = gudtTNATZ(intLine).mdecUKIN
+        gudtM(gintWriteLine).decUKINS = gudtTNATZ(intLine).mdecUKINS
 
-        gudtM(gintWriteLine).decDKEI = gudtTNATZ(intdate).mdecDKEI
-        gudtM(gintWriteLine).decDKEIS = gudtTNATZ(intdate).mdecDKEIS
-        gudtM(gintWriteLine).decUKEI = gudtTNATZ(intdate).mdecUKEI
-        gudtM(gintWriteLine).decUKEIS = gudtTNATZ(intdate).mdecUKEIS
+        gudtM(gintWriteLine).decDKEI = gudtTNATZ(intLine).mdecDKEI
+        gudtM(gintWriteLine).decDKEIS = gudtTNATZ(intLine).mdecDKEIS
+        gudtM(gintWriteLine).decUKEI = gudtTNATZ(intLine).mdecUKEI
+        gudtM(gintWriteLine).decUKEIS = gudtTNATZ(intLine).mdecUKEIS
 
         gudtM(gintWriteLine).intSKUBN = 4
 
-        gudtM(gintWriteLine).strHINBAN = gudtTNATZ(intdate).mstrHINBAN
-        gudtM(gintWriteLine).intCOLONO = gudtTNATZ(intdate).mintCOLONO
-        gudtM(gintWriteLine).intSIZENO = gudtTNATZ(intdate).mintSIZENO
-        gudtM(gintWriteLine).intKISETU = gudtTNATZ(intdate).mintKISETU
-        gudtM(gintWriteLine).strCOLONAME = gudtTNATZ(intdate).mstrCOLOR
-        gudtM(gintWriteLine).strSIZENAME = gudtTNATZ(intdate).mstrSSIZE
+        gudtM(gintWriteLine).strHINBAN = gudtTNATZ(intLine).mstrHINBAN
+        gudtM(gintWriteLine).intCOLONO = gudtTNATZ(intLine).mintCOLONO
+        gudtM(gintWriteLine).intSIZENO = gudtTNATZ(intLine).mintSIZENO
+        gudtM(gintWriteLine).intKISETU = gudtTNATZ(intLine).mintKISETU
+        gudtM(gintWriteLine).strCOLONAME = gudtTNATZ(intLine).mstrCOLOR
+        gudtM(gintWriteLine).strSIZENAME = gudtTNATZ(intLine).mstrSSIZE
         ' An error level of 1 is recorded as 3 in the written line.
-        If gudtTNATZ(intdate).mintERR = 1 Then
+        If gudtTNATZ(intLine).mintERR = 1 Then
             gudtM(gintWriteLine).intTNAERR = 3
         End If
 
         ' The key is overwritten by every line. A slip closes whenever store, kind or slip number
         ' changes, so the last line's values hold for the whole slip.
         gudtKEY.intKAISYA = gintIni会社
-        gudtKEY.intTENPO = gudtTNATZ(intdate).mintTENPO
-        gudtKEY.intHTNO = gudtTNATZ(intdate).mintHTNO
-        gudtKEY.intDENP = gudtTNATZ(intdate).mintDENP
-        gudtKEY.intKUBN = gudtTNATZ(intdate).mintKUBN
+        gudtKEY.intTENPO = gudtTNATZ(intLine).mintTENPO
+        gudtKEY.intHTNO = gudtTNATZ(intLine).mintHTNO
+        gudtKEY.intDENP = gudtTNATZ(intLine).mintDENP
+        gudtKEY.intKUBN = gudtTNATZ(intLine).mintKUBN
 
         ' The registered count rises once for each line placed in a slip buffer.
         gintTouroku_Co = gintTouroku_Co + 1
@@ -642,13 +626,11 @@ FncWrite_Item_main_Err:
     Private Function FncTNAT_Write() As Boolean
         Dim blnReturn As Boolean
         Dim intMax As Integer
-        Dim strMsg As String
 
         blnReturn = True
         ' Element 0 of gudtM is unused, so Length - 1 is the number of buffered lines. With three
         ' lines this is 3.
         intMax = gudtM.Length - 1
-        strMsg = ""
         ReDim gobjTNATZ.mudtM(gudtM.Length)
         ' Array assignment copies only the reference, so mudtM shares gudtM's array. The later
         ' ReDim in SubData_New makes a new array and leaves this one as it is.
@@ -657,10 +639,6 @@ FncWrite_Item_main_Err:
         gobjTNATZ.mudtKey = gudtKEY
 
         blnReturn = gobjTNATZ.FncTNATZ_Insert_Syori()
-
-        strMsg = strMsg & "店舗:" + Format(gudtKEY.intTENPO, "#0") & "," '店舗
-        strMsg = strMsg & "区分:" + Format(gudtKEY.intKUBN, "#0") & "," '区分
-        strMsg = strMsg & "伝票番号:" + Format(gudtKEY.intDENP, "#0") & "," '伝票番号
 
         FncTNAT_Write = blnReturn
 
@@ -732,10 +710,8 @@ FncWrite_Item_main_Err:
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
 
-        Dim strUserFile As String
         Dim intRetc As Integer
 
-        strUserFile = gobjCommDB.mstrCSV_Write_File_Name
         intRetc = gobjCommDB.mintCSV_Write_Status
         ' The return value is the write status: 0 written, 1 failed, 2 cancelled, anything else
         ' another error. Each one shows its own message.

@@ -396,7 +396,6 @@ Partial Public Class mFrmMT0742
     End Sub
 
     Private Sub subTANTO_Get(ByVal blnCheck As Boolean)
-        Dim intKaisya As Integer
         Dim lngTanto As Long
         Dim blnCheck_Flag As Boolean
         ' This stays True unless subTANTO_OK runs.
@@ -480,7 +479,6 @@ Partial Public Class mFrmMT0742
 
     Private Function FncCSV検索処理() As Boolean
         Dim blnFncCSV検索処理_Flag As Boolean
-        Dim intCsv_File As Integer
         ' The flag starts True, so a status outside 0 to 3 returns True and leaves
         ' gstrCSV_File_Name unchanged.
         blnFncCSV検索処理_Flag = True
@@ -575,7 +573,6 @@ Partial Public Class mFrmMT0742
     End Sub
 
     Private Sub subＣＳＶ書出処理()
-        Dim strFNAME As String
         Dim intRtn As Integer
 
         With gobjCommDB
@@ -602,7 +599,6 @@ Partial Public Class mFrmMT0742
 
             .pfcCSV_Write_Main()
         End With
-        strFNAME = gobjCommDB.mstrCSV_Write_File_Name
         intRtn = gobjCommDB.mintCSV_Write_Status
         Select Case intRtn
             Case 0
