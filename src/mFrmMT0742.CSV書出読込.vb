@@ -230,10 +230,10 @@ FncCSV_Write_Exit:
         '===============================================================================
 
         '   変数宣言
-        Dim strState As String
+        Dim strLineBuffer As String
 
-        Dim intFree As Integer
-        Dim intFree2 As Integer
+        Dim intLine As Integer
+        Dim intFileLine As Integer
 
         Dim SR As IO.StreamReader
 
@@ -241,8 +241,8 @@ FncCSV_Write_Exit:
         ' The file is decoded with the system ANSI code page.
         SR = New IO.StreamReader(gstrReadFile, System.Text.Encoding.Default)
 
-        intFree = 0
-        intFree2 = 0
+        intLine = 0
+        intFileLine = 0
         gintOK_Co = 0
         gintOKNG_Co = 0
         gintNG_Co = 0
@@ -258,20 +258,20 @@ FncCSV_Write_Exit:
 
         Do Until SR.Peek() = -1
 
-            strState = SR.ReadLine()
+            strLineBuffer = SR.ReadLine()
 
-            intFree2 = intFree2 + 1
+            intFileLine = intFileLine + 1
 
             ' The first four lines of the file are skipped, so data row 1 is the fifth line, and
             ' gudtTNATZ(0) never holds a row.
-            If intFree2 > 4 Then
-                intFree = intFree + 1
-                FncCSV_Data_処理(strState, intFree)
+            If intFileLine > 4 Then
+                intLine = intLine + 1
+                FncCSV_Data_処理(strLineBuffer, intLine)
             End If
 
-            ' Because intFree stays 0 during the four skipped lines, this also fires on each of
+            ' Because intLine stays 0 during the four skipped lines, this also fires on each of
             ' them; after that the counters repaint every 100 data rows (100, 200, ...).
-            If intFree Mod 100 = 0 Then
+            If intLine Mod 100 = 0 Then
 
                 lblOK_Co.Text = Format(gintOK_Co, "#,##0")
                 lblOKNG_Co.Text = Format(gintOKNG_Co, "#,##0")
@@ -282,7 +282,7 @@ FncCSV_Write_Exit:
 
             End If
 
-            CntFP.mcntFPintPbar(1) = intFree
+            CntFP.mcntFPintPbar(1) = intLine
             CntFP.cntsubFP_Disp(6)
 
         Loop
@@ -328,8 +328,8 @@ FncCSV_Write_Exit:
         ' fields beyond that count are never read.
         If arrWork.Length < gintMax_SITZMcolam Then
             '項目数チェック
-            Call FncFncCSV_Data_Set(intLine, 92, "9")
-            Call FncFncCSV_Data_Set(intLine, 91, "全体長(" & arrWork.Length & ")")
+            Call FncCSV_Data_Set(intLine, 92, "9")
+            Call FncCSV_Data_Set(intLine, 91, "全体長(" & arrWork.Length & ")")
             FncCSV_Data_処理 = False
         Else
 
@@ -395,18 +395,18 @@ FncCSV_Write_Exit:
 
         '   変数宣言
 
-        Dim strrName As String
+        Dim strName As String
         Dim intZERO As Integer
         Dim intByte As Integer
         Dim intNull As Integer
-        Dim intNumerc As Integer
+        Dim intNumeric As Integer
 
         FncCSV_Data_Check_Main = True
 
         With gudt項目Data(intXml)
 
-            strrName = .strName.Trim
-            intNumerc = .intNumeric
+            strName = .strName.Trim
+            intNumeric = .intNumeric
             intZERO = .intZero
             intByte = .intByte
             intNull = .intNull
@@ -417,16 +417,16 @@ FncCSV_Write_Exit:
             If strData = Nothing Then
                 If intNull = 0 Then
 
-                    If intNumerc = 0 Then
+                    If intNumeric = 0 Then
                         strData = " "
                     Else
                         strData = "0"
                     End If
-                    Call FncFncCSV_Data_Set(intLine, intXml, strData)
+                    Call FncCSV_Data_Set(intLine, intXml, strData)
 
                 Else
-                    Call FncFncCSV_Data_Set(intLine, 90, "1")
-                    Call FncFncCSV_Data_Set(intLine, 91, strrName & "(Nu)")
+                    Call FncCSV_Data_Set(intLine, 90, "1")
+                    Call FncCSV_Data_Set(intLine, 91, strName & "(Nu)")
                     FncCSV_Data_Check_Main = False
                 End If
 
@@ -435,23 +435,23 @@ FncCSV_Write_Exit:
                 ' The checks run in the order numeric, zero, size, and the first failure decides
                 ' the suffix N, Z or B; the zero and size checks call CLng, which needs text that
                 ' already passed the numeric check.
-                If FncNumeric_check(strData, intNumerc) Then
-                    If FncZero_check(strData, intZERO, intNumerc) Then
-                        If FncByte_check(strData, intByte, intNumerc) Then
-                            Call FncFncCSV_Data_Set(intLine, intXml, strData)
+                If FncNumeric_check(strData, intNumeric) Then
+                    If FncZero_check(strData, intZERO, intNumeric) Then
+                        If FncByte_check(strData, intByte, intNumeric) Then
+                            Call FncCSV_Data_Set(intLine, intXml, strData)
                         Else
-                            Call FncFncCSV_Data_Set(intLine, 90, "1")
-                            Call FncFncCSV_Data_Set(intLine, 91, strrName & "(B)")
+                            Call FncCSV_Data_Set(intLine, 90, "1")
+                            Call FncCSV_Data_Set(intLine, 91, strName & "(B)")
                             FncCSV_Data_Check_Main = False
                         End If
                     Else
-                        Call FncFncCSV_Data_Set(intLine, 90, "1")
-                        Call FncFncCSV_Data_Set(intLine, 91, strrName & "(Z)")
+                        Call FncCSV_Data_Set(intLine, 90, "1")
+                        Call FncCSV_Data_Set(intLine, 91, strName & "(Z)")
                         FncCSV_Data_Check_Main = False
                     End If
                 Else
-                    Call FncFncCSV_Data_Set(intLine, 90, "1")
-                    Call FncFncCSV_Data_Set(intLine, 91, strrName & "(N)")
+                    Call FncCSV_Data_Set(intLine, 90, "1")
+                    Call FncCSV_Data_Set(intLine, 91, strName & "(N)")
                     FncCSV_Data_Check_Main = False
                 End If
             End If
@@ -524,7 +524,7 @@ FncCSV_Write_Exit:
 
         '   変数宣言
         Dim intCount As Integer
-        Dim int最大値 As Long
+        Dim lng最大値 As Long
 
         FncByte_check = True
 
@@ -540,8 +540,8 @@ FncCSV_Write_Exit:
         Else
             ' The numeric limit is intByte digits, so intByte = 5 gives 99999; only the upper
             ' bound is checked, so negative values pass.
-            int最大値 = (10 ^ intByte) - 1
-            If CLng(strData) > int最大値 Then
+            lng最大値 = (10 ^ intByte) - 1
+            If CLng(strData) > lng最大値 Then
                 FncByte_check = False
             End If
 

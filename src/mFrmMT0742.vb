@@ -15,7 +15,7 @@ Partial Public Class mFrmMT0742
 #Region "クラス変数 "
     'クラス内共通使用可能変数宣言
     Dim mblnDBOpen As Boolean                               'DB Open Flg
-    Dim mstrCommand As String                               'SQLｺﾏﾝﾄﾞ
+    Dim mstrCommand As String                               'コマンドライン
 
     'ファンクションキー制御用
     Dim Fkey(24) As Boolean

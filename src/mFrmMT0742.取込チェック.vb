@@ -7,11 +7,11 @@ Partial Public Class mFrmMT0742
     ''' intXml is the field's item number. The function always returns True, so callers learn of
     ''' problems only through mintERR and mstrErr.
     ''' </summary>
-    Private Function FncFncCSV_Data_Set(ByVal intLine As Integer _
+    Private Function FncCSV_Data_Set(ByVal intLine As Integer _
                                         , ByVal intXml As Integer _
                                         , ByVal strData As String) As Boolean
 
-        FncFncCSV_Data_Set = True
+        FncCSV_Data_Set = True
 
         Dim strItem As String = ""
         Dim intfKeyCheck As Integer = 0
@@ -296,10 +296,10 @@ Partial Public Class mFrmMT0742
     ''' value, since it is derived from the plain value with tax added.
     ''' </summary>
     Private Sub subDKINUKIN_SYORI(ByVal intline As Integer)
-        Dim dekDKIN As Decimal '単価
-        Dim dekDKINS As Decimal '単価
-        Dim dekUKIN As Decimal '単価
-        Dim dekUKINS As Decimal '単価
+        Dim decDKIN As Decimal '単価
+        Dim decDKINS As Decimal '単価
+        Dim decUKIN As Decimal '単価
+        Dim decUKINS As Decimal '単価
         Dim intDKIN_F As Integer
         Dim intDKINS_F As Integer
         Dim intUKIN_F As Integer
@@ -326,10 +326,10 @@ Partial Public Class mFrmMT0742
         ' Fallback prices come from whatever product gobjSyohn currently holds. That product must
         ' have been loaded for this row's JAN beforehand.
         With gobjSyohn.mudtSYOHN(0)
-            dekDKIN = .mdecDKIN
-            dekDKINS = .mdecDKINS
-            dekUKIN = .mdecUKIN
-            dekUKINS = .mdecUKINS
+            decDKIN = .mdecDKIN
+            decDKINS = .mdecDKINS
+            decUKIN = .mdecUKIN
+            decUKINS = .mdecUKINS
         End With
         With gudtTNATZ(intline)
 
@@ -340,7 +340,7 @@ Partial Public Class mFrmMT0742
                     .mdecDKIN = .mdecDKEI / .mdecKOSU
                     intDKIN_F = 1
                 Else
-                    .mdecDKIN = dekDKIN
+                    .mdecDKIN = decDKIN
                 End If
             End If
 
@@ -349,7 +349,7 @@ Partial Public Class mFrmMT0742
                     .mdecDKINS = .mdecDKEIS / .mdecKOSU
                     intDKINS_F = 1
                 Else
-                    .mdecDKINS = dekDKINS
+                    .mdecDKINS = decDKINS
                 End If
             End If
 
@@ -382,7 +382,7 @@ Partial Public Class mFrmMT0742
                     .mdecUKIN = .mdecUKEI / .mdecKOSU
                     intUKIN_F = 1
                 Else
-                    .mdecUKIN = dekUKIN
+                    .mdecUKIN = decUKIN
                 End If
             End If
 
@@ -391,7 +391,7 @@ Partial Public Class mFrmMT0742
                     .mdecUKINS = .mdecUKEIS / .mdecKOSU
                     intUKINS_F = 1
                 Else
-                    .mdecUKINS = dekUKINS
+                    .mdecUKINS = decUKINS
                 End If
             End If
 

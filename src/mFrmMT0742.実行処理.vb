@@ -104,7 +104,7 @@ Partial Public Class mFrmMT0742
     End Sub
 
     Private Function FncDate_Check(ByVal intdate As Integer) As Boolean
-        Dim dtmdate As String
+        Dim strDate As String
         Dim blnReturn As Boolean
 
         blnReturn = True
@@ -112,8 +112,8 @@ Partial Public Class mFrmMT0742
         ' A date of 0 counts as valid. Any other value is read as yyyymmdd and formatted
         ' yyyy/mm/dd, so day 30 in February fails IsDate.
         If intdate <> 0 Then
-            dtmdate = Format(intdate, "0000/00/00")
-            If IsDate(dtmdate) = False Then
+            strDate = Format(intdate, "0000/00/00")
+            If IsDate(strDate) = False Then
                 blnReturn = False
                 GoTo FncDate_Check_Err
             End If
@@ -173,7 +173,7 @@ FncDate_Check_Err:
                        ByVal decSouData As Decimal) As Decimal
 
         'TAX計算処理
-        Dim intTaxRate As Decimal      'ＴＡＸ率
+        Dim decTaxRate As Decimal      'ＴＡＸ率
 
         '８％・１０％対応 20131001
         'TAX率算出処理
@@ -190,9 +190,9 @@ FncDate_Check_Err:
                 ' From the switch date on, the second rate applies.
                 If .mintZDATE = 0 _
                       Or .mintZDATE > intDate Then
-                    intTaxRate = .mdecRITU1
+                    decTaxRate = .mdecRITU1
                 Else
-                    intTaxRate = .mdecRITU2
+                    decTaxRate = .mdecRITU2
                 End If
                 'TAX計算
                 If blnIN Then
@@ -201,7 +201,7 @@ FncDate_Check_Err:
                         .mintInType = intHasu
                         ' CType from Decimal to Integer rounds to the nearest whole number, halves
                         ' to even, so a rate of 8.5 is passed as 8.
-                        .mintTAX = CType(intTaxRate, Integer)
+                        .mintTAX = CType(decTaxRate, Integer)
                         .subTAXIN()
                     End With
                     FncTaxSyori = gobj共通TAX.mdecTAXInData
@@ -209,7 +209,7 @@ FncDate_Check_Err:
                     With gobj共通TAX
                         .mdecTAXInData = decSouData
                         .mintInType = intHasu
-                        .mintTAX = CType(intTaxRate, Integer)
+                        .mintTAX = CType(decTaxRate, Integer)
                         .subTAXOut()
                     End With
                     FncTaxSyori = gobj共通TAX.mdecTAXOutData

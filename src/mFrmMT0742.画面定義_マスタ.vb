@@ -266,7 +266,7 @@ Partial Public Class mFrmMT0742
 
         ' Auto-run is turned on only when the first option is exactly "1". Nothing here sets
         ' it back to False.
-        If gudtCommandData(1).mstrConnand = "1" Then
+        If gudtCommandData(1).mstrCommand = "1" Then
             gblnAutoRun = True
         End If
 
@@ -312,19 +312,19 @@ Partial Public Class mFrmMT0742
     ''' </summary>
     Private Sub subＣｏｍｍａｎｄ項目定義変換処理(ByVal strData() As String)
 
-        Dim lngI As Integer
-        For lngI = 0 To strData.GetUpperBound(0)
-            Select Case lngI
+        Dim intI As Integer
+        For intI = 0 To strData.GetUpperBound(0)
+            Select Case intI
                 Case Is = 0
-                    gudtCommandData(1).mstrConnand = strData(0)
+                    gudtCommandData(1).mstrCommand = strData(0)
                 Case Is = 1
-                    gudtCommandData(2).mstrConnand = strData(1)
+                    gudtCommandData(2).mstrCommand = strData(1)
                 Case Is = 2
-                    gudtCommandData(3).mstrConnand = strData(2)
+                    gudtCommandData(3).mstrCommand = strData(2)
                 Case Is = 3
-                    gudtCommandData(4).mstrConnand = strData(3)
+                    gudtCommandData(4).mstrCommand = strData(3)
                 Case Is = 4
-                    gudtCommandData(5).mstrConnand = strData(4)
+                    gudtCommandData(5).mstrCommand = strData(4)
 
             End Select
         Next

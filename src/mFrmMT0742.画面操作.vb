@@ -233,15 +233,15 @@ Partial Public Class mFrmMT0742
 
             Case 7 'エラーPDF
                 Dim frmP As New mFrmRptPrint
-                Dim lngResult As Integer
+                Dim intResult As Integer
                 With gobjCommDB
                     If .FncGET_MSG(28, 28) Then CntFP.mcntFPstrMsg = .mstrMsg_1
                 End With
                 CntFP.cntsubFP_Disp(5)
-                lngResult = subPDFFile_Out()
+                intResult = subPDFFile_Out()
                 ' The preview only opens when subPDFFile_Out returns 0, and print type 3 is set
                 ' only in that case.
-                If lngResult = 0 Then
+                If intResult = 0 Then
                     gintPrintType = 3
                     frmP.ShowDialog()
                     frmP = Nothing
