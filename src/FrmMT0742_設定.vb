@@ -16,7 +16,7 @@ Public Class FrmMT0742_設定
     Private mfldXml() As FieldInfo                  'XmlData の各項目（宣言順）
 
     Public Sub New()
-        Me.Text = "MT0742 取込定義設定"
+        Me.Text = gstrPGMID & " 取込定義設定"
         Me.Font = New Font("MS UI Gothic", 12.0!)
         Me.StartPosition = FormStartPosition.CenterParent
         Me.ClientSize = New Size(960, 640)

@@ -40,12 +40,12 @@ Partial Public Class mFrmMT0742
         mstrXml画面定義_File = gstrAPL_PATH & mstr画面定義_File
 
         If File.Exists(mstrXml画面定義_File) Then
-            ' Shift_JIS and serializer must be set before this call. The file written at 137
+            ' Shift_JIS and serializer must be set before this call. The file written in subXML_NoFile
             ' uses the same encoding, so a created file reads back the same way.
             sr = New StreamReader(mstrXml画面定義_File, Shift_JIS)
             ' This Try also covers subXml_to_項目Data, so a malformed entry in an existing file
             ' shows message 90/90 and closes the form. The same fault in the newly created
-            ' defaults at 73 is not caught here.
+            ' defaults (the Else branch below) is not caught here.
             Try
                 mXml画面定義 = CType(serializer.Deserialize(sr), XmlData)
                 sr.Close()
@@ -58,8 +58,7 @@ Partial Public Class mFrmMT0742
                         MsgBox(.mstrMsg_1)
                     End If
                 End With
-                ' Closing a second time is harmless when the failure came after the close at
-                ' 57.
+                ' Closing a second time is harmless when the failure came after the close above.
                 sr.Close()
                 Me.Close()
             End Try
@@ -137,7 +136,7 @@ Partial Public Class mFrmMT0742
         mXml画面定義.Xmlプリンター = ""
 
         ' False overwrites any existing file. A write failure propagates out of this method
-        ' and skips the conversion at 73.
+        ' and skips the conversion in subXml_画面定義_Read.
         Dim sw As New StreamWriter(mstrXml画面定義_File, False, Shift_JIS)
         serializer.Serialize(sw, mXml画面定義)
 
@@ -154,7 +153,7 @@ Partial Public Class mFrmMT0742
 
         Dim strData() As String
 
-        ' This is overwritten at 169 by the col field of Xmlタイトル, which is 014 in the default
+        ' This is overwritten below by the col field of Xmlタイトル, which is 014 in the default
         ' file, so the value in the settings file wins.
         gudt項目Data(0).intColam = 14
 
@@ -167,7 +166,7 @@ Partial Public Class mFrmMT0742
         gHeaderTitle = strData(1).Trim     'プログラムタイトル
         strData = Split(mXml画面定義.Xml種別, ",")                      '項目データーの取得
         ' CInt throws if field 2 is not numeric. The defaults give 0 here and 1 for the header
-        ' flag at 165.
+        ' flag below.
         gint1LineFlag = CInt(strData(2))
         gstr種別 = strData(1).Trim     '種別
 
